@@ -50,7 +50,6 @@ Partial Class COMJSV8_TransKeikaDlg
         Me.ClientSize = New System.Drawing.Size(250, 91)
         Me.Controls.Add(Me.MessageLabel)
         Me.Controls.Add(Me.CancelTransButton)
-        Me.ControlBox = False
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False

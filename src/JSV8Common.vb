@@ -42,7 +42,8 @@ Public Module JSV8Common
 
     ''' <summary>Reads the stored settings into regDataOld; False when none are stored.</summary>
     Public Function RegLoad() As Boolean
-        Dim data As Object = regDataOld
+        ' Held as ValueType, not Object, so that SetValue changes this box rather than a copy of it.
+        Dim data As ValueType = regDataOld
         Dim value As String = ""
         For Each field As FieldInfo In GetType(RegData).GetFields()
             If Not JL4RegReadString(field.Name, value, HKEY_CURRENT_USER, REG_SETTINGS_KEY) Then Return False

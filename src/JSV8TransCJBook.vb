@@ -209,7 +209,7 @@ Module JSV8TransCJBook
                 '***********************************************
                 If JSV8TransCJSel.CanTranslate() Then
                     lTransMode = JESelTransBook(transKeika)
-                    oExcel.ActiveSheet.Range(" A1").Select()
+                    oExcel.ActiveSheet.Range("A1").Select()
                     ' Only -1, the cancel result, ends the book loop. Any other result goes on to
                     ' the shapes, text effects and header/footer of this sheet.
                     If lTransMode <> -1 Then
