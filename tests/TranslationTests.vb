@@ -38,6 +38,13 @@ Public Class TranslationTests
         Assert.Equal("ソフトウェア", sheet.PageSetup.RightFooter)
     End Sub
 
+    Private Shared Sub AssertHiddenBlankAndNumericLeftAlone(ByVal s As AddInSession)
+        Assert.Equal("123", s.Cell("一", "A3"))
+        Assert.Equal("电脑", s.Cell("一", "A4"))
+        Assert.Equal("电脑", s.Cell("一", "C1"))
+        Assert.Equal("", s.Cell("一", "B3"))
+    End Sub
+
     <Fact>
     Public Sub BookTranslationTranslatesEverySheetAfterTheConfirmation()
         Using s As AddInSession = NewSession()
@@ -47,21 +54,8 @@ Public Class TranslationTests
             s.Click("ALLTransBTN")
             AssertSheetOneTranslated(s)
             Assert.Equal("ソフトウェア", s.Cell("二", "A1"))
+            AssertHiddenBlankAndNumericLeftAlone(s)
             Assert.Equal({"ブック翻訳が終了しました。"}, s.Messages)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub HiddenRowsAndColumnsBlankAndNumericCellsAreLeftAlone()
-        Using s As AddInSession = NewSession()
-            s.Open(TwoSheets)
-            s.Answer("COMJSV8_AssertDialog", "OK")
-            s.Answer("MessageBoxForm", "OK")
-            s.Click("ALLTransBTN")
-            Assert.Equal("123", s.Cell("一", "A3"))
-            Assert.Equal("电脑", s.Cell("一", "A4"))
-            Assert.Equal("电脑", s.Cell("一", "C1"))
-            Assert.Equal("", s.Cell("一", "B1"))
         End Using
     End Sub
 
@@ -86,7 +80,7 @@ Public Class TranslationTests
     End Sub
 
     <Fact>
-    public Sub BookTranslationIntoANewBookLeavesTheOriginal()
+    Public Sub BookTranslationIntoANewBookLeavesTheOriginal()
         Using s As AddInSession = NewSession()
             s.ChangeSettings(Sub(d) d.CreateBookCheckBox.Checked = True)
             Dim original = s.Open(TwoSheets)
@@ -136,11 +130,12 @@ Public Class TranslationTests
     Public Sub SelectionTranslationTranslatesTheSelectedCellsInPlace()
         Using s As AddInSession = NewSession()
             s.Open(TwoSheets)
-            s.Select("一", "A2")
+            s.Select("一", "A2:C4")
             s.Answer("COMJSV8_AssertDialog", "OK")
             s.Click("PartTransBTN")
             Assert.Equal("ソフトウェア和コンピュータ", s.Cell("一", "A2"))
             Assert.Equal("电脑", s.Cell("一", "A1"))
+            AssertHiddenBlankAndNumericLeftAlone(s)
         End Using
     End Sub
 

@@ -127,7 +127,6 @@ Namespace Microsoft.Office.Interop.Excel
     End Class
 
     Public Class Workbooks
-        Implements IEnumerable(Of Workbook)
         Private ReadOnly app As Application
 
         Friend Sub New(ByVal app As Application)
@@ -153,14 +152,6 @@ Namespace Microsoft.Office.Interop.Excel
             Dim book As Workbook = app.NewWorkbook()
             book.Worksheets.Add()
             Return book
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator(Of Workbook) Implements IEnumerable(Of Workbook).GetEnumerator
-            Return app.OpenBooks.GetEnumerator()
-        End Function
-
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return GetEnumerator()
         End Function
     End Class
 
@@ -279,12 +270,6 @@ Namespace Microsoft.Office.Interop.Excel
             sheetName = name
             Selection = Range("A1")
         End Sub
-
-        Public ReadOnly Property Parent As Workbook
-            Get
-                Return book
-            End Get
-        End Property
 
         Public Property Name As String
             Get
@@ -684,12 +669,6 @@ Namespace Microsoft.Office.Interop.Excel
     Public Class Shapes
         Implements IEnumerable(Of Shape)
         Private ReadOnly list As New List(Of Shape)
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return list.Count
-            End Get
-        End Property
 
         Default Public ReadOnly Property Item(ByVal Index As Integer) As Shape
             Get
