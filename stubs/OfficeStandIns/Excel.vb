@@ -729,7 +729,8 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
     End Class
 
-    Public Class Characters
+    ''' <summary>A shape's text, as its text frame's characters or its text effect hold it.</summary>
+    Public MustInherit Class ShapeText
         Private ReadOnly shape As Shape
 
         Friend Sub New(ByVal shape As Shape)
@@ -746,21 +747,20 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
     End Class
 
-    Public Class TextEffectFormat
-        Private ReadOnly shape As Shape
+    Public Class Characters
+        Inherits ShapeText
 
         Friend Sub New(ByVal shape As Shape)
-            Me.shape = shape
+            MyBase.New(shape)
         End Sub
+    End Class
 
-        Public Property Text As String
-            Get
-                Return shape.Text
-            End Get
-            Set(ByVal value As String)
-                shape.Text = value
-            End Set
-        End Property
+    Public Class TextEffectFormat
+        Inherits ShapeText
+
+        Friend Sub New(ByVal shape As Shape)
+            MyBase.New(shape)
+        End Sub
     End Class
 
     ''' <summary>The page setup's six header and footer texts.</summary>
