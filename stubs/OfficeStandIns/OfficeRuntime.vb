@@ -100,7 +100,8 @@ Namespace Microsoft.Office.Tools.Ribbon
         Inherits RibbonControl
     End Class
 
-    Public Class RibbonMenu
+    ''' <summary>A control that holds items: a group or a menu.</summary>
+    Public MustInherit Class RibbonItemsControl
         Inherits RibbonControl
         Public ReadOnly Property Items As New List(Of RibbonControl)
         Public Overrides ReadOnly Property Children As IEnumerable(Of RibbonControl)
@@ -110,14 +111,12 @@ Namespace Microsoft.Office.Tools.Ribbon
         End Property
     End Class
 
+    Public Class RibbonMenu
+        Inherits RibbonItemsControl
+    End Class
+
     Public Class RibbonGroup
-        Inherits RibbonControl
-        Public ReadOnly Property Items As New List(Of RibbonControl)
-        Public Overrides ReadOnly Property Children As IEnumerable(Of RibbonControl)
-            Get
-                Return Items
-            End Get
-        End Property
+        Inherits RibbonItemsControl
     End Class
 
     Public Class RibbonTab
