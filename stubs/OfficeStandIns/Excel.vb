@@ -338,13 +338,21 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>The range from the first to the last row and column that hold a value; A1 on an empty sheet.</summary>
         Public ReadOnly Property UsedRange As Range
             Get
-                Dim keys = CellData.Where(Function(p) p.Value.Value IsNot Nothing).Select(Function(p) p.Key).ToList()
-                If keys.Count = 0 Then Return Range("A1")
-                Dim rows = keys.Select(Function(k) k \ (MaxColumns + 1))
-                Dim cols = keys.Select(Function(k) k Mod (MaxColumns + 1))
-                Return New Range(Me, rows.Min(), cols.Min(), rows.Max(), cols.Max())
+                Dim cells = ValueCells()
+                If cells.Count = 0 Then Return Range("A1")
+                Return Bounds(cells)
             End Get
         End Property
+
+        ''' <summary>The row and column of each cell that holds a value.</summary>
+        Friend Function ValueCells() As List(Of (Row As Long, Column As Long))
+            Return CellData.Where(Function(p) p.Value.Value IsNot Nothing).Select(Function(p) (p.Key \ (MaxColumns + 1), p.Key Mod (MaxColumns + 1))).ToList()
+        End Function
+
+        ''' <summary>The block from the first to the last row and column of some cells.</summary>
+        Friend Function Bounds(ByVal cells As List(Of (Row As Long, Column As Long))) As Range
+            Return New Range(Me, cells.Min(Function(p) p.Row), cells.Min(Function(p) p.Column), cells.Max(Function(p) p.Row), cells.Max(Function(p) p.Column))
+        End Function
 
         ''' <summary>A range by an address as Excel writes it: A1, $A$1:$B$2, A:D or 1:3.</summary>
         Public ReadOnly Property Range(ByVal Cell1 As Object) As Range
@@ -613,9 +621,9 @@ Namespace Microsoft.Office.Interop.Excel
 
         ''' <summary>The block that holds the range's constant cells; an error when there are none.</summary>
         Public Function SpecialCells(ByVal Type As XlCellType) As Range
-            Dim found = sheet.CellData.Where(Function(p) p.Value.Value IsNot Nothing).Select(Function(p) New With {.r = p.Key \ (Worksheet.MaxColumns + 1), .c = p.Key Mod (Worksheet.MaxColumns + 1)}).Where(Function(p) p.r >= row1 AndAlso p.r <= row2 AndAlso p.c >= col1 AndAlso p.c <= col2).ToList()
+            Dim found = sheet.ValueCells().Where(Function(p) p.Row >= row1 AndAlso p.Row <= row2 AndAlso p.Column >= col1 AndAlso p.Column <= col2).ToList()
             If found.Count = 0 Then Throw New System.Runtime.InteropServices.COMException("No cells were found.")
-            Return New Range(sheet, found.Min(Function(p) p.r), found.Min(Function(p) p.c), found.Max(Function(p) p.r), found.Max(Function(p) p.c))
+            Return sheet.Bounds(found)
         End Function
 
         ''' <summary>The range grown, edges included, until it is bordered by empty rows and columns.</summary>
@@ -625,8 +633,8 @@ Namespace Microsoft.Office.Interop.Excel
                 Dim grown As Boolean = True
                 While grown
                     grown = False
-                    For Each p In sheet.CellData.Where(Function(x) x.Value.Value IsNot Nothing).Select(Function(x) x.Key)
-                        Dim r As Long = p \ (Worksheet.MaxColumns + 1), c As Long = p Mod (Worksheet.MaxColumns + 1)
+                    For Each p In sheet.ValueCells()
+                        Dim r As Long = p.Row, c As Long = p.Column
                         If r >= r1 - 1 AndAlso r <= r2 + 1 AndAlso c >= c1 - 1 AndAlso c <= c2 + 1 AndAlso Not (r >= r1 AndAlso r <= r2 AndAlso c >= c1 AndAlso c <= c2) Then
                             r1 = Math.Min(r1, r) : r2 = Math.Max(r2, r) : c1 = Math.Min(c1, c) : c2 = Math.Max(c2, c)
                             grown = True
