@@ -51,7 +51,7 @@ Module JB7_RunExport
             On Error GoTo 0
             If aErrNum <> 0 Then
                 Dim szErrMsg As String
-                szErrMsg = "ｴﾗｰ番号 " & Str(Err.Number) & Err.Source & " でｴﾗｰが発生しました。" & Chr(13) & Err.Description
+                szErrMsg = "ｴﾗｰ番号 " & Str(aErrNum) & Err.Source & " でｴﾗｰが発生しました。" & Chr(13) & Err.Description
                 MsgBox(szErrMsg, MsgBoxStyle.OkOnly, "エラー")
 
                 Exit Sub

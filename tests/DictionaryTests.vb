@@ -84,4 +84,15 @@ Public Class DictionaryTests
             Assert.Equal("", s.Cell("取込", "A1"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ASelectionWithoutConstantsShowsTheNumberOfTheError()
+        Using s As New AddInSession()
+            s.Open(<workbook><sheet name="対訳"/></workbook>)
+            s.Select("対訳", "A1:B2")
+            s.Answer("MessageBoxForm", "OK")
+            s.Click("TMWriteGBBtn")
+            Assert.Matches("^ｴﾗｰ番号 +-?[1-9][0-9]* でｴﾗｰが発生しました。", s.Messages.Single())
+        End Using
+    End Sub
 End Class
