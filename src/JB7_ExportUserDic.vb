@@ -2,13 +2,13 @@ Imports Microsoft.Office.Interop
 
 Friend Module JB7_ExportUserDic
     ''' <summary>
-    ''' Reads four columns per row, from the first worksheet onward, and hands each row to the
+    ''' Reads four columns per row, from the active worksheet onward, and hands each row to the
     ''' dictionary component. The column order depends on blnIsPN.
     ''' </summary>
     Public Sub Handler_4()
         Dim oDicApp As Object, oResWsh As Excel.Worksheet
         Dim lngResRow As Long, intExportStrCount As Integer
-        Dim lngLastSheet As Long, lngDefWs As Long
+        Dim lngLastSheet As Long, lngDefWs As Long, lngFirstWs As Long
         Dim lngColNum As Long, lngRowNum As Long
         Dim strComment1 As String, strYomi As String
         Dim blnIsIchiran As Boolean, blnIsPN As Boolean
@@ -32,7 +32,7 @@ Friend Module JB7_ExportUserDic
         If RC < 0 Then GoTo EXIT_HANDLER
 
         lngResRow = 1 : intExportStrCount = 0
-        lngRowNum = 1 : lngDefWs = 1
+        lngRowNum = 1 : lngFirstWs = lngDefWs
         Do
             ' Maps the running row number onto a row of the current sheet, 1 to 65536. For
             ' example, lngRowNum 65537 gives row 1 of the next sheet.
@@ -44,10 +44,11 @@ Friend Module JB7_ExportUserDic
                oResWsh.Cells(lngColNum, 4).Value = Nothing Then
                 Exit Do
             End If
-            ' After row 65536 the scan moves to the next worksheet. If there is none, it stops.
+            ' After row 65536 the scan moves to the next worksheet. If there is none, it stops
+            ' with row 65536 counted.
             If lngColNum = 65536 Then
                 lngDefWs = lngDefWs + 1
-                If lngDefWs > lngLastSheet Then Exit Do
+                If lngDefWs > lngLastSheet Then lngRowNum = lngRowNum + 1 : Exit Do
                 oResWsh = oExcel.ActiveWorkbook.Worksheets(lngDefWs)
                 oResWsh.Activate()
             End If
@@ -65,7 +66,7 @@ Friend Module JB7_ExportUserDic
             intYomiCol = 1 : intComment1Col = 2 : intHinsiCol = 3 : intHinsi0Col = 4
         End If
 
-        lngDefWs = 1
+        lngDefWs = lngFirstWs : oResWsh = oExcel.ActiveWorkbook.Worksheets(lngDefWs)
         For lngRowNum = 1 To intExportStrCount
             lngColNum = (lngRowNum - 1) Mod 65536 + 1
             strYomi = oResWsh.Cells(lngColNum, intYomiCol).Value
@@ -77,13 +78,12 @@ Friend Module JB7_ExportUserDic
                 Exit For
             End If
             RC = oDicApp.ExportUserDic(strYomi, strComment1, strHinsi, strHinsi0)
-            If RC >= 0 Then
-                If lngColNum = 65536 Then
-                    lngDefWs = lngDefWs + 1
-                    If lngDefWs > lngLastSheet Then Exit For
-                    oResWsh = oExcel.ActiveWorkbook.Worksheets(lngDefWs)
-                    oResWsh.Activate()
-                End If
+            ' A refused row (RC below 0) is skipped, and the sheet still moves on after row 65536.
+            If lngColNum = 65536 Then
+                lngDefWs = lngDefWs + 1
+                If lngDefWs > lngLastSheet Then Exit For
+                oResWsh = oExcel.ActiveWorkbook.Worksheets(lngDefWs)
+                oResWsh.Activate()
             End If
         Next
 EXIT_HANDLER:
@@ -99,7 +99,7 @@ EXIT_HANDLER:
     Public Sub Handler_2()
         Dim oDicApp As Object, oResWsh As Excel.Worksheet
         Dim lngResRow As Long, intExportStrCount As Integer
-        Dim lngLastSheet As Long, lngDefWs As Long
+        Dim lngLastSheet As Long, lngDefWs As Long, lngFirstWs As Long
         Dim lngColNum As Long, lngRowNum As Long
         Dim strYomi As String
         Dim blnIsIchiran As Boolean, blnIsPN As Boolean
@@ -119,7 +119,7 @@ EXIT_HANDLER:
         If RC < 0 Then GoTo EXIT_HANDLER
 
         lngResRow = 1 : intExportStrCount = 0
-        lngRowNum = 1 : lngDefWs = 1
+        lngRowNum = 1 : lngFirstWs = lngDefWs
         Do
             lngColNum = (lngRowNum - 1) Mod 65536 + 1
             If oResWsh.Cells(lngColNum, 1).Value = Nothing And _
@@ -130,7 +130,7 @@ EXIT_HANDLER:
             End If
             If lngColNum = 65536 Then
                 lngDefWs = lngDefWs + 1
-                If lngDefWs > lngLastSheet Then Exit Do
+                If lngDefWs > lngLastSheet Then lngRowNum = lngRowNum + 1 : Exit Do
                 oResWsh = oExcel.ActiveWorkbook.Worksheets(lngDefWs)
                 oResWsh.Activate()
             End If
@@ -147,7 +147,7 @@ EXIT_HANDLER:
             intFuyS = 1 : strHinsi0 = "普通名詞" : intMeishi = 2 : strFuyS = "名詞"
         End If
 
-        lngDefWs = 1
+        lngDefWs = lngFirstWs : oResWsh = oExcel.ActiveWorkbook.Worksheets(lngDefWs)
         For lngRowNum = 1 To intExportStrCount
             lngColNum = (lngRowNum - 1) Mod 65536 + 1
             strHinsi = oResWsh.Cells(lngColNum, intFuyS).Value
@@ -155,13 +155,12 @@ EXIT_HANDLER:
             ' strHinsi0 and strFuyS are never empty here, so this test never ends the loop.
             If strHinsi = "" And strHinsi0 = "" And strYomi = "" And strFuyS = "" Then Exit For
             RC = oDicApp.ExportUserDic(strHinsi, strHinsi0, strYomi, strFuyS)
-            If RC >= 0 Then
-                If lngColNum = 65536 Then
-                    lngDefWs = lngDefWs + 1
-                    If lngDefWs > lngLastSheet Then Exit For
-                    oResWsh = oExcel.ActiveWorkbook.Worksheets(lngDefWs)
-                    oResWsh.Activate()
-                End If
+            ' A refused row (RC below 0) is skipped, and the sheet still moves on after row 65536.
+            If lngColNum = 65536 Then
+                lngDefWs = lngDefWs + 1
+                If lngDefWs > lngLastSheet Then Exit For
+                oResWsh = oExcel.ActiveWorkbook.Worksheets(lngDefWs)
+                oResWsh.Activate()
             End If
         Next
 EXIT_HANDLER:

@@ -69,13 +69,12 @@ Module JB7_ImportUserDic
 
             lSetErrNumber = oJsDic.ImportUserDic(strStopWord, strForbiddenWord, strProhibition, strRequirements, cboRangeRet)
             ' A failed record is skipped, but lRow still advances, so its sheet row stays empty.
-            If lSetErrNumber >= 0 Then
+            With oWs
+                ' Row within the current sheet: lRow 65536 gives row 65536, and lRow 65537
+                ' gives row 1 of the next sheet.
+                lngRow = (lRow - 1) Mod 65536 + 1
 
-                With oWs
-                    ' Row within the current sheet: lRow 65536 gives row 65536, and lRow 65537
-                    ' gives row 1 of the next sheet.
-                    lngRow = (lRow - 1) Mod 65536 + 1
-
+                If lSetErrNumber >= 0 Then
 
                     .Cells(lngRow, lSJISJPCol).Value = strStopWord
                     .Cells(lngRow, lSJISJPCol).Font.Name = regDataNew.szSJISFont
@@ -96,34 +95,36 @@ Module JB7_ImportUserDic
 
 
                     oExcel.ActiveCell.Font.Name = regDataNew.szSJISFont
+                End If
 
-                    ' The sheet is full after row 65536. Fit its columns, then move to the next
-                    ' sheet, appending one at the end when the workbook has no more.
-                    If lngRow = 65536 Then
+                ' The sheet is full after row 65536, even when its last record failed. Fit its
+                ' columns, then move to the next sheet, appending one at the end when the workbook
+                ' has no more.
+                If lngRow = 65536 Then
 
-                        .Columns.EntireColumn.Item("A:D").AutoFit()
-                        lWsIdx = lWsIdx + 1
-                        If lWsIdx > lWsCnt Then
-                            oExcel.ActiveWorkbook.Worksheets.Add(After:=oExcel.ActiveWorkbook.Worksheets(oExcel.ActiveWorkbook.Worksheets.Count))
-                        End If
-                        oWs = oExcel.ActiveWorkbook.Worksheets(lWsIdx)
-                        oWs.Activate()
-
+                    .Columns.EntireColumn.Item("A:D").AutoFit()
+                    lWsIdx = lWsIdx + 1
+                    If lWsIdx > lWsCnt Then
+                        oExcel.ActiveWorkbook.Worksheets.Add(After:=oExcel.ActiveWorkbook.Worksheets(oExcel.ActiveWorkbook.Worksheets.Count))
                     End If
-                End With
+                    oWs = oExcel.ActiveWorkbook.Worksheets(lWsIdx)
+                    oWs.Activate()
 
-            End If
+                End If
+            End With
+
         Next
 
         With oWs
-            .Columns.EntireColumn.Item("A:B").AutoFit()
+            .Columns.EntireColumn.Item("A:D").AutoFit()
         End With
 
 
 ExitFor:
 
         'Translation Memory 辞書ダイアログを閉じる
-        oJsDic.ExitDicProcess()
+        ' ExitDicProcess runs only if CreateObject succeeded.
+        If oJsDic IsNot Nothing Then oJsDic.ExitDicProcess()
         oJsDic = Nothing
 
     End Sub

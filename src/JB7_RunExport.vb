@@ -26,11 +26,12 @@ Module JB7_RunExport
         lSelRows = oExcel.ActiveWindow.RangeSelection.Rows.Count
         lCerColumn = oExcel.ActiveWindow.RangeSelection.Columns.Count
 
-        ' Fewer than two selected columns falls back to the region around A1; more than two is
-        ' rejected.
+        ' Fewer than two selected columns falls back to the region around A1, whose rows then
+        ' count as selected; more than two is rejected.
         If lCerColumn < 2 Then
             oExcel.Range("A1").Select()
             oExcel.Selection.CurrentRegion.Select()
+            lSelRows = oExcel.ActiveWindow.RangeSelection.Rows.Count
         Else
             If lCerColumn > 2 Then
                 RunExportErrMsg(1, -902)
@@ -45,13 +46,15 @@ Module JB7_RunExport
         ' Only cells holding constants are used; SpecialCells raises an error when there are none.
         With oExcel.ActiveWindow.RangeSelection.SpecialCells(Excel.XlCellType.xlCellTypeConstants)
             Dim aErrNum As Integer
-            ' Keep the number before On Error GoTo 0, which resets Err.
+            Dim aErrSource, aErrDescription As String
+            ' Keep the number, source and description before On Error GoTo 0, which resets Err.
             aErrNum = Err.Number
+            aErrSource = Err.Source : aErrDescription = Err.Description
 
             On Error GoTo 0
             If aErrNum <> 0 Then
                 Dim szErrMsg As String
-                szErrMsg = "ｴﾗｰ番号 " & Str(aErrNum) & Err.Source & " でｴﾗｰが発生しました。" & Chr(13) & Err.Description
+                szErrMsg = "ｴﾗｰ番号 " & Str(aErrNum) & aErrSource & " でｴﾗｰが発生しました。" & Chr(13) & aErrDescription
                 MsgBox(szErrMsg, MsgBoxStyle.OkOnly, "エラー")
 
                 Exit Sub
@@ -123,7 +126,8 @@ Module JB7_RunExport
 ' Also reached on error, so the dictionary process is exited then too.
 ExportCli:
 
-            oJsDic.ExitDicProcess()
+            ' ExitDicProcess runs only if CreateObject succeeded.
+            If oJsDic IsNot Nothing Then oJsDic.ExitDicProcess()
             oJsDic = Nothing
 
         End With

@@ -92,8 +92,11 @@ JB7RunImportLoopNext:
 ' either way.
 JB7_RunImport_EXIT:
 
-        eachObj.ClipboardErase()
-        eachObj.ExitDicProcess()
+        ' Both run only if CreateObject succeeded.
+        If eachObj IsNot Nothing Then
+            eachObj.ClipboardErase()
+            eachObj.ExitDicProcess()
+        End If
         eachObj = Nothing
 
     End Sub

@@ -210,8 +210,8 @@ Module JSV8TransCJBook
                 If JSV8TransCJSel.CanTranslate() Then
                     lTransMode = JESelTransBook(transKeika)
                     oExcel.ActiveSheet.Range("A1").Select()
-                    ' Only -1, the cancel result, ends the book loop. Any other result goes on to
-                    ' the shapes, text effects and header/footer of this sheet.
+                    ' Only -1, the result of a cancel or a failure, ends the book loop. Any other
+                    ' result goes on to the shapes, text effects and header/footer of this sheet.
                     If lTransMode <> -1 Then
                         GoTo gen
                     Else
@@ -334,7 +334,7 @@ gen:
                     eachRange.Font.Name = L_Select_Font(regDataNew.nCJJC_Sel, 1)
                     My.Computer.Clipboard.Clear()
                 Else
-                    Exit Function
+                    Return -1
                 End If
             End If
         Next
@@ -343,7 +343,9 @@ gen:
         ' leave the running total unchanged.
         iProgressPast = iProgressPast + TransHen
         JESelTransBook = 0
+        Exit Function
 JESelTransBook_EXIT:
+        JESelTransBook = -1
     End Function
 
 End Module

@@ -213,8 +213,8 @@ Err_GoTo2:
 
                             eachCell.Copy()
                             ' Only a positive result means translated text is on the clipboard.
-                            ' Any other result stops the remaining cells, but bSucceeded stays
-                            ' True and the function still returns 0.
+                            ' Any other result stops the remaining cells and the function
+                            ' returns -1.
                             lngRet = JSWordClipTransClip(L_Select(regDataNew.nCJJC_Sel), 1, 2)
                             If lngRet > 0 Then
 
@@ -236,15 +236,16 @@ Err_GoTo2:
                                     My.Computer.Clipboard.Clear()
 
                                 Catch ex As Exception
-
+                                    bSucceeded = False
                                 End Try
                             Else
+                                bSucceeded = False
                                 GoTo J8_Exit1
                             End If
                         End If
                     End If
                 Catch ex As Exception
-
+                    bSucceeded = False
                 End Try
             Next
 

@@ -69,6 +69,38 @@ Public Class DictionaryTests
         End Using
     End Sub
 
+    <Theory>
+    <InlineData("AB")>
+    <InlineData("ABCD")>
+    Public Sub UserDictionaryExportGoesOnFromTheActiveSheetPastRow65536(ByVal columns As String)
+        Using s As New AddInSession()
+            Dim book = s.Open(<workbook><sheet name="表紙"><cell row="1" column="1">ぶどう</cell><cell row="1" column="2">grape</cell></sheet>
+                                  <sheet name="目次"/><sheet name="登録"/><sheet name="続き"/></workbook>)
+            For Each c As Char In columns
+                book.Worksheets("登録").Range(c & "1:" & c & "65536").Value = If(c = "A"c, "りんご", "apple")
+                book.Worksheets("続き").Range(c & "1:" & c & "65535").Value = If(c = "A"c, "みかん", "orange")
+                book.Worksheets("続き").Range(c & "65536").Value = If(c = "A"c, "もも", "peach")
+            Next
+            s.Select("登録", "A1")
+            s.Click("UserDicWriteBtn")
+            s.Open(<workbook><sheet name="取込"/></workbook>)
+            s.Click("UserDicReadBtn")
+            Assert.Equal({"りんご", "みかん", "もも", ""}, Enumerable.Range(1, 4).Select(Function(i) s.Cell("取込", "A" & i)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AWholeColumnSelectionExportsTheRegionAroundA1()
+        Using s As New AddInSession()
+            s.Open(<workbook><sheet name="対訳"><cell row="1" column="1">コンピュータ</cell><cell row="1" column="2">电脑</cell></sheet></workbook>)
+            s.Select("対訳", "A:A")
+            s.Click("TMWriteGBBtn")
+            s.Open(<workbook><sheet name="取込"/></workbook>)
+            s.Click("TMReadGBBtn")
+            Assert.Equal({"コンピュータ", "电脑"}, Row(s, "取込", 1, "AB"))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub MoreThanTwoSelectedColumnsAreRefused()
         Using s As New AddInSession()
@@ -92,7 +124,7 @@ Public Class DictionaryTests
             s.Select("対訳", "A1:B2")
             s.Answer("MessageBoxForm", "OK")
             s.Click("TMWriteGBBtn")
-            Assert.Matches("^ｴﾗｰ番号 +-?[1-9][0-9]* でｴﾗｰが発生しました。", s.Messages.Single())
+            Assert.Matches("^ｴﾗｰ番号 +-?[1-9][0-9]*\S+ でｴﾗｰが発生しました。\r.+", s.Messages.Single())
         End Using
     End Sub
 End Class

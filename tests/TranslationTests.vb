@@ -182,6 +182,23 @@ Public Class TranslationTests
     End Sub
 
     <Fact>
+    Public Sub AFailingEngineEndsWithoutACompletionMessage()
+        Using s As AddInSession = NewSession()
+            s.ChangeSettings(Sub(d) d.SelToClipboardCheckBox.Checked = True)
+            s.Open(TwoSheets)
+            s.Select("一", "A1:A2")
+            JBV6_ExternalAPI.JSWordEnd()
+            s.Click("PartTransBTN")
+            s.Answer("COMJSV8_AssertDialog", "OK")
+            s.Click("ALLTransBTN")
+            s.Answer("COMJSV8_AssertDialog", "OK")
+            s.Click("SheetTransBTN")
+            Assert.Empty(s.Messages)
+            Assert.Equal("电脑", s.Cell("一", "A1"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CancelInTheProgressWindowStopsTheTranslation()
         Using s As AddInSession = NewSession()
             s.Open(<workbook><sheet name="一">
