@@ -1,4 +1,4 @@
-''' <summary>J7 to J10: entries moved between sheets and the dictionaries, and the rules they rest on.</summary>
+''' <summary>Entries moved between sheets and the dictionaries, and the rules they rest on.</summary>
 Public Class DictionaryTests
 
     Private Shared Function Row(ByVal s As AddInSession, ByVal sheet As String, ByVal number As Integer, ByVal columns As String) As String()

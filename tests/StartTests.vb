@@ -2,7 +2,7 @@ Imports System.Diagnostics
 Imports System.IO
 Imports Microsoft.Win32
 
-''' <summary>J1 start, J2 direction, J6 settings and J11 close, and the host's start command.</summary>
+''' <summary>Start, direction, settings and close, and the host's start command.</summary>
 Public Class StartTests
 
     Private Shared Function StoredSetting(ByVal name As String) As String

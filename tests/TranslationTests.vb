@@ -1,4 +1,4 @@
-''' <summary>J3 book, J4 sheet and J5 selection translation, and the rules they rest on.</summary>
+''' <summary>Book, sheet and selection translation, and the rules they rest on.</summary>
 Public Class TranslationTests
 
     ''' <summary>A session translating simplified Chinese to Japanese, with two terms stored.</summary>
