@@ -417,7 +417,7 @@ Terminate: Exit Sub
         TransMethodBtn.Label = L_Select_Str(nCJ_JCSel)
         ' This runs last, so it only happens after the tables and the button label have been set
         ' without error. Any earlier error jumps past it to Terminate.
-        JL4RegWriteString("TransPreParations", "GO", -2147483647L, "Software\Quatevel\jBeijing7\EXCEL")
+        JL4RegWriteString("TransPreParations", "GO", HKEY_CURRENT_USER, "Software\Quatevel\jBeijing7\EXCEL")
 
 Terminate: Exit Sub
     End Sub

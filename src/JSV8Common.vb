@@ -21,7 +21,7 @@ Public Module JSV8Common
         Public bDisplayCompleteMessage As Boolean
     End Structure
 
-    Private Const HKEY_CURRENT_USER As Long = -2147483647
+    Public Const HKEY_CURRENT_USER As Long = -2147483647
     Private Const REG_SETTINGS_KEY As String = "Software\ExcelJSVR2007"
 
     Public oExcel As Excel.Application
@@ -76,7 +76,7 @@ Public Module JSV8Common
         Next
     End Sub
 
-    ''' <summary>Writes a string value; hKey is a registry hive's handle, such as -2147483647 for HKEY_CURRENT_USER.</summary>
+    ''' <summary>Writes a string value; hKey is a registry hive's handle, such as HKEY_CURRENT_USER.</summary>
     Public Sub JL4RegWriteString(ByVal name As String, ByVal value As String, ByVal hKey As Long, ByVal subKey As String)
         Using key As RegistryKey = RegistryKey.OpenBaseKey(CType(hKey, RegistryHive), RegistryView.Default).CreateSubKey(subKey)
             key.SetValue(name, value)

@@ -306,7 +306,7 @@ gen:
             Else
                 ' In batch mode the registry value is read again for every cell. "STOP" ends this
                 ' sheet.
-                FncReturn = JL4RegReadString("FileTransGoSetting", MsgTextCJ, -2147483647, "Software\Quatevel\jBeijing7")
+                FncReturn = JL4RegReadString("FileTransGoSetting", MsgTextCJ, HKEY_CURRENT_USER, "Software\Quatevel\jBeijing7")
                 If MsgTextCJ = "STOP" Then
                     Exit Function
                 End If
