@@ -3,17 +3,16 @@ Imports Microsoft.Office.Interop.Excel
 Module JSV8TransCJSel
     Sub Handler()
 
-        Dim COMJSV8_Assert1 As New COMJSV8_AssertDialog
-        Dim COMJSV8_CompleteDKnow As New COMJSV8_CompleteDialog
+        Dim AssertDlg As New COMJSV8_AssertDialog
+        Dim CompleteDlg As New COMJSV8_CompleteDialog
 
     'Mutexセット        複数同時実行抑止
-        Dim LeJSV8Y1 As Long
 
         ' Errors are ignored so that execution always reaches J8_Exit and the "Get" call on
         ' MutexTrans that pairs with the "Set" call below.
         On Error Resume Next
 
-        LeJSV8Y1 = JSWordKjdllState(L_Select(regDataNew.nCJJC_Sel), "Set", "MutexTrans", 1000)
+        JSWordKjdllState(L_Select(regDataNew.nCJJC_Sel), "Set", "MutexTrans", 1000)
 
 '翻訳
         JSWordAppInitial(L_Select(regDataNew.nCJJC_Sel), 2)
@@ -26,12 +25,12 @@ Module JSV8TransCJSel
         If regDataNew.bSelToClipboard Then
             If TransJESelWithHiddenSheet() = 0 Then
                 If regDataNew.bDisplayCompleteMessage Then
-                    COMJSV8_CompleteDKnow.ShowDialog()
+                    CompleteDlg.ShowDialog()
                 End If
             End If
         Else
             If regDataNew.bDisplayAlert Then
-                COMJSV8_Assert1.ShowDialog()
+                AssertDlg.ShowDialog()
                 If gbCanceled Then GoTo J8_Exit
             End If
             If CanTranslate() Then
@@ -45,7 +44,7 @@ J8_Exit:
         '毎回の起動確認を行ったときの終了作業を行う
         JSWordClose(L_Select(regDataNew.nCJJC_Sel))
 
-        LeJSV8Y1 = JSWordKjdllState(L_Select(regDataNew.nCJJC_Sel), "Get", "MutexTrans", 0)
+        JSWordKjdllState(L_Select(regDataNew.nCJJC_Sel), "Get", "MutexTrans", 0)
     End Sub
 
     Function TransJESelWithHiddenSheet() As Long
@@ -67,8 +66,8 @@ J8_Exit:
         ' Selections over 10,000 cells are refused before anything is copied.
         If oExcel.ActiveWindow.RangeSelection.Count > 10000 Then GoTo Err_GoTo2
 
-        Dim n20100531 As Long
-        n20100531 = JSWordKjdllState(L_Select(regDataNew.nCJJC_Sel), "Set", "ClipTransInvoke", 1)
+        Dim lngRet As Long
+        lngRet = JSWordKjdllState(L_Select(regDataNew.nCJJC_Sel), "Set", "ClipTransInvoke", 1)
 
         oExcel.Selection.Copy()
         Dim savesheetname As String
@@ -86,7 +85,7 @@ J8_Exit:
         ' mode.
         i04_ws.Paste(i04_ws.Range(Hani))
         i04_ws.Activate()
-        n20100531 = JESelTrans(Hani)
+        lngRet = JESelTrans(Hani)
 
         i04_ws.Activate()
         i04_ws.Range(Hani).Select()
@@ -97,7 +96,7 @@ J8_Exit:
 
         i04_ws.Visible = XlSheetVisibility.xlSheetVeryHidden
         oExcel.Application.ScreenUpdating = True
-        TransJESelWithHiddenSheet = n20100531
+        TransJESelWithHiddenSheet = lngRet
         Exit Function
 
 Err_GoTo:
@@ -171,8 +170,6 @@ Err_GoTo2:
 
     Function JESelTrans(ByVal wStrHanni As String) As Long
 
-        Dim COMJSV8_CompleteDKnow As New COMJSV8_CompleteDialog
-
         Dim i04_ws As Worksheet
         i04_ws = oExcel.ActiveSheet
 
@@ -203,13 +200,12 @@ Err_GoTo2:
                     End If
 
                     '空白でないかつ非表示でないセルが対象
-                    If oExcel.Rows(CType(eachCell, Range).Row).EntireRow.Hidden = False And oExcel.Columns(CType(eachCell, Range).Column).EntireColumn.Hidden = False Then
+                    If oExcel.Rows(eachCell.Row).EntireRow.Hidden = False And oExcel.Columns(eachCell.Column).EntireColumn.Hidden = False Then
                         ' Blank cells are skipped, and so are cells whose value IsNumeric accepts,
                         ' including text such as "12".
                         If eachCell.Text <> "" And Not (IsNumeric(eachCell.Value)) Then
 
-                            Dim n20100531 As Long
-                            n20100531 = JSWordKjdllState(L_Select(regDataNew.nCJJC_Sel), "Set", "ClipTransInvoke", 1)
+                            JSWordKjdllState(L_Select(regDataNew.nCJJC_Sel), "Set", "ClipTransInvoke", 1)
 
                             eachCell.Copy()
                             ' Only a positive result means translated text is on the clipboard.
@@ -274,10 +270,6 @@ J8_Exit1:
     Function JESelTransOnly() As Integer
 
         Dim i04_sel As Range
-        Dim COMJSV8_CompleteDKnow As New COMJSV8_CompleteDialog
-
-        Dim i04_ws As Worksheet
-        i04_ws = oExcel.ActiveSheet
 
         i04_sel = oExcel.Selection
 
@@ -287,21 +279,12 @@ J8_Exit1:
             Exit Function
         End If
 
-    '2009.01.09---対応方法に対するフラグ---
-        Dim i09_flg As Boolean
-        i09_flg = False '（False：対応なし）
-
-        Dim JP As Integer
-
-        JP = i04_sel.Count
-
         Dim TMP_TRANS_WINDOW As New COMJSV8_TransKeikaDlg
 
         Dim lngRet As Long
         TMP_TRANS_WINDOW.Show()
 
-        Dim STR_BufferTemp As String
-        STR_BufferTemp = JSWordClipErase()
+        JSWordClipErase()
 
         Try
             For Each itemRange As Range In i04_sel
@@ -314,11 +297,10 @@ J8_Exit1:
                     If TMP_TRANS_WINDOW.bSelTransFlag = True Then GoTo J8_Exit1
 
                     '空白でないかつ非表示でないセルが対象
-                    If oExcel.Rows(CType(itemRange, Range).Row).EntireRow.Hidden = False And oExcel.Columns(CType(itemRange, Range).Column).EntireColumn.Hidden = False Then
+                    If oExcel.Rows(itemRange.Row).EntireRow.Hidden = False And oExcel.Columns(itemRange.Column).EntireColumn.Hidden = False Then
                         If itemRange.Text <> "" And Not (IsNumeric(itemRange.Value)) Then
 
-                            Dim n20100531 As Long
-                            n20100531 = JSWordKjdllState(L_Select(regDataNew.nCJJC_Sel), "Set", "ClipTransInvoke", 1)
+                            JSWordKjdllState(L_Select(regDataNew.nCJJC_Sel), "Set", "ClipTransInvoke", 1)
 
                             itemRange.Copy()
                             lngRet = JSWordClipTransClip(L_Select(regDataNew.nCJJC_Sel), 1, 2)
