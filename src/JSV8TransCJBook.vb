@@ -25,17 +25,15 @@ Module JSV8TransCJBook
 
     Sub Handler()
         Dim eachSheet As Long
-        Dim StrInBuf(260), WorkSheetName As String
-        Dim StrOutBuf(260) As String
+        Dim WorkSheetName As String
         Dim eachSheetNow, eachSheetAdd As Excel.Worksheet
         Dim HWREngine_Rtn As Boolean
-        Dim ires As Long
         Dim transKeika As New COMJSV8_TransKeikaDlg
-        Dim AsserDlg As New COMJSV8_AssertDialog
+        Dim AssertDlg As New COMJSV8_AssertDialog
         Dim WkBookTarget As Excel.Workbook
         Dim WkBookFrom As Excel.Workbook
         Dim lTransMode As Long
-        Dim vbPropertys(260) As Long
+        Dim lSheetVisible(260) As Long
 
         gstrTransMode = "Book"
 
@@ -88,7 +86,6 @@ Module JSV8TransCJBook
             If regDataNew.bCreateBook = True Then
                 Try
                     WkBookFrom = oExcel.ActiveWorkbook
-                    ires = 1
                     oExcel.Application.ScreenUpdating = False
 
                     ' Visibility is saved by sheet position, for at most 260 sheets, and every
@@ -96,7 +93,7 @@ Module JSV8TransCJBook
                     ' afterwards.
                     For eachSheet = 1 To oExcel.Worksheets.Count
                         eachSheetNow = oExcel.Worksheets(eachSheet)
-                        vbPropertys(eachSheet) = eachSheetNow.Visible
+                        lSheetVisible(eachSheet) = eachSheetNow.Visible
                         eachSheetNow.Visible = True
                     Next
 
@@ -111,16 +108,15 @@ Module JSV8TransCJBook
                     WkBookTarget = oExcel.ActiveWorkbook
                     WkBookTarget.Activate()
                     '＊＊＊＊＊翻訳後シートの非表示を解除する＊＊＊＊＊
-                    WkBookTarget = oExcel.ActiveWorkbook
                     For eachSheet = 1 To oExcel.Worksheets.Count
                         eachSheetNow = oExcel.Worksheets(eachSheet)
-                        eachSheetNow.Visible = vbPropertys(eachSheet)
+                        eachSheetNow.Visible = lSheetVisible(eachSheet)
                     Next
 
                     '＊＊＊＊＊翻訳前シートの表示/非表示を復元する＊＊＊＊＊
                     For eachSheet = 1 To oExcel.Worksheets.Count
                         eachSheetNow = WkBookFrom.Worksheets(eachSheet)
-                        eachSheetNow.Visible = vbPropertys(eachSheet)
+                        eachSheetNow.Visible = lSheetVisible(eachSheet)
                     Next
 
                     With oExcel.Application
@@ -140,7 +136,7 @@ Module JSV8TransCJBook
 
             Else
                 If regDataNew.bDisplayAlert = True Then
-                    AsserDlg.ShowDialog()
+                    AssertDlg.ShowDialog()
                     If gbCanceled = True Then
                         Exit Sub
                     End If
@@ -169,9 +165,7 @@ Module JSV8TransCJBook
                 '戻り値（1=TRUE,2=FALSE)
                 '***********************************************
                 If JSV8TransCJSel.CanTranslate() Then
-                    Dim objTranStartCell As Excel.Range
-                    objTranStartCell = eachSheetNow.UsedRange
-                    iProgressEnd = iProgressEnd + objTranStartCell.Count
+                    iProgressEnd = iProgressEnd + eachSheetNow.UsedRange.Count
                 End If
             Catch ex As Exception
             End Try
@@ -181,7 +175,7 @@ Module JSV8TransCJBook
         If bBatch = False Then
             transKeika.Show()
         Else
-            ires = PostMessage(p_hWnd, WM_OFFICE_MESS, OFF_MESS_PROGRESS_MAX, iProgressEnd)
+            PostMessage(p_hWnd, WM_OFFICE_MESS, OFF_MESS_PROGRESS_MAX, iProgressEnd)
         End If
         '***********************************************
         'Word+JdlL制御(Bookモード),SelectTrans=APP_INITIAL,JTMode=JB_XX_WORDKJ_EX
@@ -271,24 +265,17 @@ gen:
     '--------------------------------------------------------------------------
     Function JESelTransBook(ByVal TKDlg As COMJSV8_TransKeikaDlg) As Long
         On Error GoTo JESelTransBook_EXIT
-        Dim FncReturn As Boolean
         Dim eachRange As Excel.Range
         Dim MsgTextCJ As String = ""
         Dim TransHen As Long
         Dim KjdllRtn As Long
-        Dim buf As String
-        Dim iHen As Long
-        Dim Total As Long
-        Dim xlBatch As Boolean
         Dim xlObject As Excel.Range
-        Dim eachRow As Integer
+        Dim eachChar As Integer
         Dim szClip As String
         Dim xlSheet As Excel.Worksheet
 
         xlSheet = oExcel.ActiveSheet
         xlObject = xlSheet.UsedRange
-        xlBatch = True
-        Total = xlObject.Count
         TransHen = 0
 
         For Each eachRange In xlObject
@@ -306,11 +293,11 @@ gen:
             Else
                 ' In batch mode the registry value is read again for every cell. "STOP" ends this
                 ' sheet.
-                FncReturn = JL4RegReadString("FileTransGoSetting", MsgTextCJ, HKEY_CURRENT_USER, "Software\Quatevel\jBeijing7")
+                JL4RegReadString("FileTransGoSetting", MsgTextCJ, HKEY_CURRENT_USER, "Software\Quatevel\jBeijing7")
                 If MsgTextCJ = "STOP" Then
                     Exit Function
                 End If
-                iHen = PostMessage(p_hWnd, WM_OFFICE_MESS, OFF_MESS_PROGRESS_POS, iProgressPast + TransHen)
+                PostMessage(p_hWnd, WM_OFFICE_MESS, OFF_MESS_PROGRESS_POS, iProgressPast + TransHen)
             End If
 
             ' Only cells in visible rows and columns whose displayed text is not empty and whose
@@ -318,16 +305,16 @@ gen:
             If (oExcel.Rows(eachRange.Row).EntireRow.Hidden = False And oExcel.Columns(eachRange.Column).EntireColumn.Hidden = False) AndAlso (eachRange.Text <> "" And Not IsNumeric(eachRange.Value)) Then
                 ' The clipboard is cleared, the cell is copied, the engine translates the
                 ' clipboard, and the result is read back as text.
-                buf = JSWordClipErase()
+                JSWordClipErase()
                 eachRange.Copy()
                 KjdllRtn = JSWordClipTransClip(L_Select(regDataNew.nCJJC_Sel), 1, 2)
                 If KjdllRtn > 0 Then
                     szClip = My.Computer.Clipboard.GetText()
-                    For eachRow = 1 To Len(szClip)
+                    For eachChar = 1 To Len(szClip)
                         ' Carriage returns become spaces. Line feeds stay, and Excel shows them as
                         ' in-cell line breaks.
-                        If Asc(Mid(szClip, eachRow, 1)) = 13 Then
-                            Mid(szClip, eachRow, 1) = " "
+                        If Asc(Mid(szClip, eachChar, 1)) = 13 Then
+                            Mid(szClip, eachChar, 1) = " "
                         End If
                     Next
                     eachRange.Value = szClip

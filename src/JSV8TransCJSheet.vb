@@ -8,7 +8,7 @@ Module JSV8TransCJSheet
     '***********************************************
     Sub Handler()
         Dim transKeika As New COMJSV8_TransKeikaDlg
-        Dim AsserDlg As New COMJSV8_AssertDialog
+        Dim AssertDlg As New COMJSV8_AssertDialog
         Dim eachSheetNow As Excel.Worksheet
         Dim lTransMode As Long
 
@@ -18,7 +18,7 @@ Module JSV8TransCJSheet
         ' Preset so that only a confirmation dialog that clears it lets the translation go on.
         gbCanceled = True
         If regDataNew.bDisplayAlert Then
-            AsserDlg.ShowDialog()
+            AssertDlg.ShowDialog()
             If gbCanceled Then Exit Sub
         End If
 
