@@ -7,9 +7,9 @@ Friend Module JB7_ExportUserDic
     ''' </summary>
     Public Sub Handler_4()
         Dim oDicApp As Object, oResWsh As Excel.Worksheet
-        Dim lngResRow As Long, intExportStrCount As Integer
+        Dim intExportStrCount As Integer
         Dim lngLastSheet As Long, lngDefWs As Long, lngFirstWs As Long
-        Dim lngColNum As Long, lngRowNum As Long
+        Dim lngSheetRow As Long, lngRowNum As Long
         Dim strComment1 As String, strYomi As String
         Dim blnIsIchiran As Boolean, blnIsPN As Boolean
         Dim strHinsi0 As String, strHinsi As String
@@ -31,22 +31,21 @@ Friend Module JB7_ExportUserDic
         RC = oDicApp.SetDlgTitle(2)
         If RC < 0 Then GoTo EXIT_HANDLER
 
-        lngResRow = 1 : intExportStrCount = 0
         lngRowNum = 1 : lngFirstWs = lngDefWs
         Do
             ' Maps the running row number onto a row of the current sheet, 1 to 65536. For
             ' example, lngRowNum 65537 gives row 1 of the next sheet.
-            lngColNum = (lngRowNum - 1) Mod 65536 + 1
+            lngSheetRow = (lngRowNum - 1) Mod 65536 + 1
             ' The first row with all four cells empty ends the count.
-            If oResWsh.Cells(lngColNum, 1).Value = Nothing And _
-               oResWsh.Cells(lngColNum, 2).Value = Nothing And _
-               oResWsh.Cells(lngColNum, 3).Value = Nothing And _
-               oResWsh.Cells(lngColNum, 4).Value = Nothing Then
+            If oResWsh.Cells(lngSheetRow, 1).Value = Nothing And _
+               oResWsh.Cells(lngSheetRow, 2).Value = Nothing And _
+               oResWsh.Cells(lngSheetRow, 3).Value = Nothing And _
+               oResWsh.Cells(lngSheetRow, 4).Value = Nothing Then
                 Exit Do
             End If
             ' After row 65536 the scan moves to the next worksheet. If there is none, it stops
             ' with row 65536 counted.
-            If lngColNum = 65536 Then
+            If lngSheetRow = 65536 Then
                 lngDefWs = lngDefWs + 1
                 If lngDefWs > lngLastSheet Then lngRowNum = lngRowNum + 1 : Exit Do
                 oResWsh = oExcel.ActiveWorkbook.Worksheets(lngDefWs)
@@ -68,18 +67,18 @@ Friend Module JB7_ExportUserDic
 
         lngDefWs = lngFirstWs : oResWsh = oExcel.ActiveWorkbook.Worksheets(lngDefWs)
         For lngRowNum = 1 To intExportStrCount
-            lngColNum = (lngRowNum - 1) Mod 65536 + 1
-            strYomi = oResWsh.Cells(lngColNum, intYomiCol).Value
-            strComment1 = oResWsh.Cells(lngColNum, intComment1Col).Value
-            strHinsi = oResWsh.Cells(lngColNum, intHinsiCol).Value
-            strHinsi0 = oResWsh.Cells(lngColNum, intHinsi0Col).Value
+            lngSheetRow = (lngRowNum - 1) Mod 65536 + 1
+            strYomi = oResWsh.Cells(lngSheetRow, intYomiCol).Value
+            strComment1 = oResWsh.Cells(lngSheetRow, intComment1Col).Value
+            strHinsi = oResWsh.Cells(lngSheetRow, intHinsiCol).Value
+            strHinsi0 = oResWsh.Cells(lngSheetRow, intHinsi0Col).Value
             ' An all-empty row stops the export early.
             If strYomi = "" And strComment1 = "" And strHinsi = "" And strHinsi0 = "" Then
                 Exit For
             End If
             RC = oDicApp.ExportUserDic(strYomi, strComment1, strHinsi, strHinsi0)
             ' A refused row (RC below 0) is skipped, and the sheet still moves on after row 65536.
-            If lngColNum = 65536 Then
+            If lngSheetRow = 65536 Then
                 lngDefWs = lngDefWs + 1
                 If lngDefWs > lngLastSheet Then Exit For
                 oResWsh = oExcel.ActiveWorkbook.Worksheets(lngDefWs)
@@ -98,9 +97,9 @@ EXIT_HANDLER:
     ''' </summary>
     Public Sub Handler_2()
         Dim oDicApp As Object, oResWsh As Excel.Worksheet
-        Dim lngResRow As Long, intExportStrCount As Integer
+        Dim intExportStrCount As Integer
         Dim lngLastSheet As Long, lngDefWs As Long, lngFirstWs As Long
-        Dim lngColNum As Long, lngRowNum As Long
+        Dim lngSheetRow As Long, lngRowNum As Long
         Dim strYomi As String
         Dim blnIsIchiran As Boolean, blnIsPN As Boolean
         Dim intMeishi As Integer, intFuyS As Integer, strHinsi0 As String, strHinsi As String
@@ -118,17 +117,16 @@ EXIT_HANDLER:
         RC = oDicApp.SetDlgTitle(2)
         If RC < 0 Then GoTo EXIT_HANDLER
 
-        lngResRow = 1 : intExportStrCount = 0
         lngRowNum = 1 : lngFirstWs = lngDefWs
         Do
-            lngColNum = (lngRowNum - 1) Mod 65536 + 1
-            If oResWsh.Cells(lngColNum, 1).Value = Nothing And _
-               oResWsh.Cells(lngColNum, 2).Value = Nothing And _
-               oResWsh.Cells(lngColNum, 3).Value = Nothing And _
-               oResWsh.Cells(lngColNum, 4).Value = Nothing Then
+            lngSheetRow = (lngRowNum - 1) Mod 65536 + 1
+            If oResWsh.Cells(lngSheetRow, 1).Value = Nothing And _
+               oResWsh.Cells(lngSheetRow, 2).Value = Nothing And _
+               oResWsh.Cells(lngSheetRow, 3).Value = Nothing And _
+               oResWsh.Cells(lngSheetRow, 4).Value = Nothing Then
                 Exit Do
             End If
-            If lngColNum = 65536 Then
+            If lngSheetRow = 65536 Then
                 lngDefWs = lngDefWs + 1
                 If lngDefWs > lngLastSheet Then lngRowNum = lngRowNum + 1 : Exit Do
                 oResWsh = oExcel.ActiveWorkbook.Worksheets(lngDefWs)
@@ -149,14 +147,14 @@ EXIT_HANDLER:
 
         lngDefWs = lngFirstWs : oResWsh = oExcel.ActiveWorkbook.Worksheets(lngDefWs)
         For lngRowNum = 1 To intExportStrCount
-            lngColNum = (lngRowNum - 1) Mod 65536 + 1
-            strHinsi = oResWsh.Cells(lngColNum, intFuyS).Value
-            strYomi = oResWsh.Cells(lngColNum, intMeishi).Value
+            lngSheetRow = (lngRowNum - 1) Mod 65536 + 1
+            strHinsi = oResWsh.Cells(lngSheetRow, intFuyS).Value
+            strYomi = oResWsh.Cells(lngSheetRow, intMeishi).Value
             ' strHinsi0 and strFuyS are never empty here, so this test never ends the loop.
             If strHinsi = "" And strHinsi0 = "" And strYomi = "" And strFuyS = "" Then Exit For
             RC = oDicApp.ExportUserDic(strHinsi, strHinsi0, strYomi, strFuyS)
             ' A refused row (RC below 0) is skipped, and the sheet still moves on after row 65536.
-            If lngColNum = 65536 Then
+            If lngSheetRow = 65536 Then
                 lngDefWs = lngDefWs + 1
                 If lngDefWs > lngLastSheet Then Exit For
                 oResWsh = oExcel.ActiveWorkbook.Worksheets(lngDefWs)
