@@ -11,7 +11,7 @@ Module JB7_ImportUserDic
         Dim lngRange As Integer
         Dim lngRow As Long
         Dim lRow, lSetErrNumber, lWsIdx, lWsCnt As Long
-        Dim strStopWord, strForbiddenWord, strProhibition, strRequirements As String
+        Dim strSJISJP, strSJISChina, strBig5China, strSJISPro As String
         Dim bFindSJIS, bFindBig5 As Boolean
         Dim lSJISJPCol, lSJISChinaCol, lBig5ChinaCol, lSJISProCol As Long
 
@@ -44,10 +44,10 @@ Module JB7_ImportUserDic
             GoTo ExitFor
         End If
 
-        strStopWord = ""
-        strForbiddenWord = ""
-        strProhibition = ""
-        strRequirements = ""
+        strSJISJP = ""
+        strSJISChina = ""
+        strBig5China = ""
+        strSJISPro = ""
 
 
         ' The four values always fill columns A to D; bFindSJIS only changes their order.
@@ -67,7 +67,7 @@ Module JB7_ImportUserDic
 
         For lRow = 1 To lngRange
 
-            lSetErrNumber = oJsDic.ImportUserDic(strStopWord, strForbiddenWord, strProhibition, strRequirements, cboRangeRet)
+            lSetErrNumber = oJsDic.ImportUserDic(strSJISJP, strSJISChina, strBig5China, strSJISPro, cboRangeRet)
             ' A failed record is skipped, but lRow still advances, so its sheet row stays empty.
             With oWs
                 ' Row within the current sheet: lRow 65536 gives row 65536, and lRow 65537
@@ -76,13 +76,13 @@ Module JB7_ImportUserDic
 
                 If lSetErrNumber >= 0 Then
 
-                    .Cells(lngRow, lSJISJPCol).Value = strStopWord
+                    .Cells(lngRow, lSJISJPCol).Value = strSJISJP
                     .Cells(lngRow, lSJISJPCol).Font.Name = regDataNew.szSJISFont
 
-                    .Cells(lngRow, lSJISChinaCol).Value = strForbiddenWord
+                    .Cells(lngRow, lSJISChinaCol).Value = strSJISChina
                     .Cells(lngRow, lSJISChinaCol).Font.Name = regDataNew.szSJISFont
 
-                    .Cells(lngRow, lBig5ChinaCol).Value = strProhibition
+                    .Cells(lngRow, lBig5ChinaCol).Value = strBig5China
 
                     If bFindBig5 Then
                         .Cells(lngRow, lBig5ChinaCol).Font.Name = regDataNew.szBIG5Font
@@ -90,7 +90,7 @@ Module JB7_ImportUserDic
                         .Cells(lngRow, lBig5ChinaCol).Font.Name = regDataNew.szGBFont
                     End If
 
-                    .Cells(lngRow, lSJISProCol).Value = strRequirements
+                    .Cells(lngRow, lSJISProCol).Value = strSJISPro
                     .Cells(lngRow, lSJISProCol).Font.Name = regDataNew.szSJISFont
 
 
