@@ -5,8 +5,8 @@ Friend Module JB7_RunImport
 
     Sub Handler(ByVal GBorB5 As Integer)
         Dim eachSheet As Excel.Worksheet
-        Dim eachObj As Object
-        Dim eachClm As Integer
+        Dim oJsDic As Object
+        Dim eachEntry As Integer
         Dim iWorksheets, iWorksheetsMax As Long
         Dim eachRow, JB7_Return As Long
 
@@ -21,23 +21,23 @@ Friend Module JB7_RunImport
             iWorksheets = eachSheet.Index
         End With
 
-        eachObj = CreateObject("ExcelTMI.Application")
-        JB7_Return = eachObj.SetDlgTitle(1)
+        oJsDic = CreateObject("ExcelTMI.Application")
+        JB7_Return = oJsDic.SetDlgTitle(1)
         If JB7_Return < 0 Then GoTo JB7_RunImport_EXIT
 
-        With eachObj
+        With oJsDic
             JB7_Return = .SetInpTMDic(GBorB5)
             If JB7_Return < 0 Then GoTo JB7_RunImport_EXIT
 
             JB7_Return = .SetInpTMRng
 
-            eachClm = 1
+            eachEntry = 1
             eachRow = 1
             JB7_Return = 0
             ' The loop continues only while the last fetch returned 0. -99999 ends it, and any
             ' other negative result jumps to the loop end, where the zero test stops it as well.
             Do While JB7_Return = 0
-                JB7_Return = .GetTMStrFC(0, eachClm)
+                JB7_Return = .GetTMStrFC(0, eachEntry)
                 If JB7_Return < 0 Then
                     If JB7_Return <> -99999 Then
                         GoTo JB7RunImportLoopNext
@@ -46,10 +46,10 @@ Friend Module JB7_RunImport
                     End If
                 End If
 
-                eachSheet.Cells((eachRow), 1).Font.Name = regDataNew.szSJISFont    '2014/12/4 Upd
-                eachSheet.Cells((eachRow), 1).PasteSpecial()
+                eachSheet.Cells(eachRow, 1).Font.Name = regDataNew.szSJISFont    '2014/12/4 Upd
+                eachSheet.Cells(eachRow, 1).PasteSpecial()
 
-                JB7_Return = .GetTMStrFC(1, eachClm)
+                JB7_Return = .GetTMStrFC(1, eachEntry)
                 If JB7_Return < 0 Then
                     If JB7_Return <> -99999 Then
                         GoTo JB7RunImportLoopNext
@@ -59,15 +59,15 @@ Friend Module JB7_RunImport
                 End If
                 ' 0 selects the GB font for column B; any other value selects the BIG5 font.
                 If GBorB5 = 0 Then
-                    eachSheet.Cells((eachRow), 2).Font.Name = regDataNew.szGBFont
+                    eachSheet.Cells(eachRow, 2).Font.Name = regDataNew.szGBFont
                 Else
-                    eachSheet.Cells((eachRow), 2).Font.Name = regDataNew.szBIG5Font
+                    eachSheet.Cells(eachRow, 2).Font.Name = regDataNew.szBIG5Font
                 End If
-                eachSheet.Cells((eachRow + 1 - 1), 2).PasteSpecial()   'added 2(A),3(B) #85
+                eachSheet.Cells(eachRow, 2).PasteSpecial()   'added 2(A),3(B) #85
 
-                eachClm = eachClm + 1
+                eachEntry = eachEntry + 1
                 eachRow = eachRow + 1
-                ' Row 65536 is the last row filled on a sheet. The entry index eachClm keeps
+                ' Row 65536 is the last row filled on a sheet. The entry index eachEntry keeps
                 ' counting across sheets.
                 If eachRow > 65536 Then
                     eachSheet.Columns.EntireColumn("A:B").AutoFit()    'added 2(A),3(B) #85
@@ -93,11 +93,11 @@ JB7RunImportLoopNext:
 JB7_RunImport_EXIT:
 
         ' Both run only if CreateObject succeeded.
-        If eachObj IsNot Nothing Then
-            eachObj.ClipboardErase()
-            eachObj.ExitDicProcess()
+        If oJsDic IsNot Nothing Then
+            oJsDic.ClipboardErase()
+            oJsDic.ExitDicProcess()
         End If
-        eachObj = Nothing
+        oJsDic = Nothing
 
     End Sub
 
