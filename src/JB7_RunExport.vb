@@ -12,8 +12,8 @@ Module JB7_RunExport
         Dim oJsDic As Object
         Dim lCerRange, lCerColumn As Integer
         Dim cboRangeRet As Integer
-        Dim lSelRows, lColCount, lStartRow, lStartCol As Integer
-        Dim lCerSheetIndex As Integer
+        Dim lSelRows, lColCount As Integer
+        Dim lRangeRow As Integer
 
 
         ' Errors are ignored here so that a SpecialCells failure can be read from Err just below.
@@ -40,9 +40,6 @@ Module JB7_RunExport
         End If
 
 
-        If oExcel.ActiveWindow.RangeSelection.Count = 0 Then
-        End If
-
         ' Only cells holding constants are used; SpecialCells raises an error when there are none.
         With oExcel.ActiveWindow.RangeSelection.SpecialCells(Excel.XlCellType.xlCellTypeConstants)
             Dim aErrNum As Integer
@@ -64,9 +61,6 @@ Module JB7_RunExport
 
             cboRangeRet = .Rows.Count
             lColCount = .Columns.Count
-
-            lStartRow = .Row
-            lStartCol = .Column
 
             If cboRangeRet <= 0 Or lColCount <> 2 Then
                 RunExportErrMsg(1, -801)
@@ -91,31 +85,30 @@ Module JB7_RunExport
                     'エクスポートする範囲を設定する
                     lCerRange = oJsDic.SetExpTMRng(cboRangeRet)
 
-                    lCerSheetIndex = 0
                     ' Cells are addressed relative to the constants range, and this index is the
                     ' row number error messages report.
-                    For lCerSheetIndex = 1 To cboRangeRet
-                        If Len(.Cells(lCerSheetIndex, 1).Text) > 0 And Len(.Cells(lCerSheetIndex, 2).Text) > 0 Then
+                    For lRangeRow = 1 To cboRangeRet
+                        If Len(.Cells(lRangeRow, 1).Text) > 0 And Len(.Cells(lRangeRow, 2).Text) > 0 Then
                             ' Values pass through the clipboard: slot 0 takes column 1, and slot 1
                             ' + GBorB5 takes column 2 (GBorB5 = 1 gives slot 2).
-                            .Cells(lCerSheetIndex, 1).Copy()
+                            .Cells(lRangeRow, 1).Copy()
                             lCerRange = oJsDic.GetRecStrFromCB(0)
                             If lCerRange < 0 Then
                                 ' -99999 ends the whole loop without a log line; any other
                                 ' negative is logged and the next row is tried.
                                 If lCerRange = -99999 Then Exit For
-                                RunExportErrMsg(lCerSheetIndex, lCerRange)
+                                RunExportErrMsg(lRangeRow, lCerRange)
                             Else
-                                .Cells(lCerSheetIndex, 2).Copy()
+                                .Cells(lRangeRow, 2).Copy()
                                 lCerRange = oJsDic.GetRecStrFromCB(1 + GBorB5)
                                 If lCerRange < 0 Then
                                     If lCerRange = -99999 Then Exit For
-                                    RunExportErrMsg(lCerSheetIndex, lCerRange)
+                                    RunExportErrMsg(lRangeRow, lCerRange)
                                 Else
                                     lCerRange = oJsDic.UpdateTMDic(GBorB5)
                                     If lCerRange < 0 Then
                                         If lCerRange = -99999 Then Exit For
-                                        RunExportErrMsg(lCerSheetIndex, lCerRange)
+                                        RunExportErrMsg(lRangeRow, lCerRange)
                                     End If
                                 End If
                             End If
