@@ -427,12 +427,12 @@ Terminate: Exit Sub
     '*==========================================*
     Private Sub TransMethodBtn_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles TransMethodBtn.Click
         On Error GoTo Terminate
-        Dim L_Form1 As New COMJSV8_TMSel
-        L_Form1.ShowDialog()
-        If L_Form1.DialogResult = DialogResult.OK Then
+        Dim TMSelDlg As New COMJSV8_TMSel
+        TMSelDlg.ShowDialog()
+        If TMSelDlg.DialogResult = DialogResult.OK Then
             ' SelectedIndex is zero-based while the tables start at 1, so list row 0 maps to entry
             ' 1. For example, the third row gives nCJ_JCSel = 3.
-            nCJ_JCSel = L_Form1.TMListBox.SelectedIndex + 1
+            nCJ_JCSel = TMSelDlg.TMListBox.SelectedIndex + 1
             ' This keeps regDataNew in step with the visible choice, because Load reads the
             ' starting selection from nCJJC_Sel.
             regDataNew.nCJJC_Sel = nCJ_JCSel
@@ -475,8 +475,8 @@ Terminate: Exit Sub
         On Error GoTo Terminate
         ' The dialog result is not checked, so any effect of the settings dialog depends only on
         ' the dialog itself.
-        Dim L_Form1 As New COMJSV8EnvDialog
-        L_Form1.ShowDialog()
+        Dim EnvDlg As New COMJSV8EnvDialog
+        EnvDlg.ShowDialog()
 
 Terminate: Exit Sub
     End Sub
