@@ -6,12 +6,11 @@ Module JSV8TransCJSel
         Dim AssertDlg As New COMJSV8_AssertDialog
         Dim CompleteDlg As New COMJSV8_CompleteDialog
 
-    'Mutexセット        複数同時実行抑止
-
         ' Errors are ignored so that execution always reaches J8_Exit and the "Get" call on
         ' MutexTrans that pairs with the "Set" call below.
         On Error Resume Next
 
+    'Mutexセット        複数同時実行抑止
         JSWordKjdllState(L_Select(regDataNew.nCJJC_Sel), "Set", "MutexTrans", 1000)
 
 '翻訳
@@ -67,7 +66,7 @@ J8_Exit:
         If oExcel.ActiveWindow.RangeSelection.Count > 10000 Then GoTo Err_GoTo2
 
         Dim lngRet As Long
-        lngRet = JSWordKjdllState(L_Select(regDataNew.nCJJC_Sel), "Set", "ClipTransInvoke", 1)
+        JSWordKjdllState(L_Select(regDataNew.nCJJC_Sel), "Set", "ClipTransInvoke", 1)
 
         oExcel.Selection.Copy()
         Dim savesheetname As String
